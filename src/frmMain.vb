@@ -101,7 +101,7 @@ Public Class frmMain
         For Each p In listProcesses()
             SelectAltToolStripMenuItem.DropDownItems.Add(New ToolStripMenuItem(p.Name, p.GetIconImage, AddressOf SelectAlt_Click) With {
                                                          .Tag = p,
-                                                         .Checked = AltPP?.Id = p.Id})
+                                                         .Checked = If(AltPP?.Id = p.Id, False)})
         Next
     End Sub
     Public Function listProcesses() As List(Of Process)
