@@ -15,8 +15,6 @@ Public MustInherit Class WithClients
         Environment.SetEnvironmentVariable("BIGCHAT_STUB_LOG", Log)
     End Sub
 
-    ' Shown is left unpumped: after it, Mono reads the window state back from the X server, and
-    ' on 64-bit it reads a maximized window as normal.
     Protected Function ShownForm() As frmMain
         IO.File.WriteAllText(Log, "")
         form = New frmMain
