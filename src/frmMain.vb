@@ -96,6 +96,10 @@ Public Class frmMain
     End Sub
 
     Private Sub SelectAltToolStripMenuItem_DropDownOpening(sender As Object, e As EventArgs) Handles SelectAltToolStripMenuItem.DropDownOpening
+        For Each item As ToolStripItem In SelectAltToolStripMenuItem.DropDownItems.Cast(Of ToolStripItem).ToList()
+            item.Image?.Dispose()
+            item.Dispose()
+        Next
         SelectAltToolStripMenuItem.DropDownItems.Clear()
         SelectAltToolStripMenuItem.DropDownItems.Add(New ToolStripMenuItem("Someone", Nothing, AddressOf SelectAlt_Click) With {.Tag = Nothing, .Checked = AltPP Is Nothing})
         For Each p In listProcesses()
