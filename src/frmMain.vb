@@ -154,7 +154,7 @@ Public Class frmMain
     End Sub
 
     Public Sub mangleSysMenu()
-        SetWindowLong(Me.Handle, -16, GetWindowLong(Me.Handle, -16) Or &H80000 Or &H20000)
+        SetWindowLong(Me.Handle, -16, GetWindowLong(Me.Handle, -16) Or WindowStyles.WS_SYSMENU Or WindowStyles.WS_MINIMIZEBOX)
         If hSysMenu <> 0 Then
             ModifyMenuA(hSysMenu, SC_CLOSE, MF_BYCOMMAND, SC_CLOSE, "&Close")
             SetMenuItemBitmaps(hSysMenu, SC_CLOSE, MF_BYCOMMAND, 5, IntPtr.Zero)
