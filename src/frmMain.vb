@@ -223,7 +223,7 @@ Public Class frmMain
     End Sub
 
     Private Sub frmMain_MouseWheel(ByVal sender As Object, ByVal e As MouseEventArgs) Handles Me.MouseWheel
-        If AltPP IsNot Nothing AndAlso Not AltPP.HasExited Then SendMessage(AltPP.MainWindowHandle, WM_KEYDOWN, If(e.Delta > 0, 33, 34), 0)
+        If AltPP IsNot Nothing AndAlso Not AltPP.HasExited Then SendMessage(AltPP.MainWindowHandle, WM_KEYDOWN, If(e.Delta > 0, Keys.PageUp, Keys.PageDown), 0)
     End Sub
 
     Private Sub MaximizeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MaximizeToolStripMenuItem.Click
